@@ -129,7 +129,7 @@ Public Class classLib
         ReDim strWords(0)
         ReDim strSepWords(0)
 
-        While strText.Length > 0 AndAlso intRealWordIndex < strText.Length
+        While strText.Length > 0 AndAlso (intRealWordIndex < strText.Length Or intWordIndex = 0)
             '-to identify a separation word, we look for the next alphanumeric character
             '----EDIT MADE HERE: DEACCENTED text
             If strWords.Length > 0 Then
@@ -604,11 +604,13 @@ ErrHandler:
         Do While i > 0 AndAlso Asc(Mid(txtThisTextBox.Text, i, 1)) <> 13
             i = i - 1
         Loop
-        j = txtThisTextBox.SelectionStart
+        j = txtThisTextBox.SelectionStart + 1
         Do While j > 0 AndAlso j <= Len(txtThisTextBox.Text) AndAlso Asc(Mid(txtThisTextBox.Text, j, 1)) <> 13
             j = j + 1
         Loop
-        If i < j And i > 0 Then
+        ' On the first line there is no CR before the caret: -1 stands for one, so i + 2 is 1.
+        If i = 0 Then i = -1
+        If i < j Then
             ' i + 2 skips the CR and LF that end the previous line, and the length stops before
             ' the next CR; the line is returned deaccented.
             getClickedLine = deAccent(Mid(txtThisTextBox.Text, i + 2, j - i - 2))
@@ -854,6 +856,7 @@ ErrHandler:
         For i = 30 To 255
             strAllChar = strAllChar & Chr(i)
         Next
+        Console.WriteLine(strAllChar)
     End Sub
 
     'HELPER****************************************************
@@ -893,8 +896,8 @@ ErrHandler:
     End Function
 
     Public Function LeftCleanStr(ByVal strInput As String) As String
-        Do While Len(strInput) > 0 And Mid(strInput, 1, 1) = Chr(13) & Chr(10)
-            strInput = Mid(strInput, 2, Len(strInput) - 1)
+        Do While Len(strInput) > 0 And Mid(strInput, 1, 2) = Chr(13) & Chr(10)
+            strInput = Mid(strInput, 3, Len(strInput) - 2)
         Loop
         Return strInput
     End Function
@@ -1235,7 +1238,7 @@ ErrHandler:
                 ' The word's first character is already known to be a letter, so the scan resumes
                 ' one past it.
                 i = intLastWord + 1
-            Loop While i < strInput.Length
+            Loop While i <= strInput.Length
             Return strWord
         End If
     End Function
