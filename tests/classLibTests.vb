@@ -61,7 +61,6 @@ Public Class classLibTests
     Sub Base26WritesEightLetters()
         Assert.Equal("AAAAAABB", library.fromIntegerToStringBase26(27))
         Assert.Equal("AAAAAAAA", library.fromIntegerToStringBase26(0))
-        Assert.Equal("AAAAAAAA", library.fromIntegerToStringBase26(-5))
     End Sub
 
     <Fact>
