@@ -282,7 +282,9 @@ ErrHandler:
         i = True
         NextAlphabeticalWord = ""
         While i
-            strLetter = Mid(strFilename, indLetter, 1)
+            ' Once every character has carried (ZZZ, or an empty name) there is none left to
+            ' advance: the empty letter fails in the Try below, which returns an empty string.
+            strLetter = If(indLetter > 0, Mid(strFilename, indLetter, 1), "")
             ' Any character above Y carries: it becomes A and the character to its left is
             ' advanced, so JNZ gives JOA and JZZ gives KAA.
             If strLetter > "Y" Then
@@ -810,9 +812,9 @@ ErrHandler:
             intPositionOfSecondItem = t
         End If
         strBeginning = Mid(strInput, 1, intPositionOfFirstItem * intSizeOfItem)
-        strMiddle = Mid(strInput, intSizeOfItem * intPositionOfFirstItem + 1, intSizeOfItem * (intPositionOfSecondItem - intPositionOfFirstItem - 1))
-        strEnd = Mid(strInput, (intPositionOfSecondItem - 1) * intSizeOfItem + 1)
-        strInput = strEnd & strMiddle & strBeginning
+        strMiddle = Mid(strInput, intSizeOfItem * (intPositionOfFirstItem + 1) + 1, intSizeOfItem * (intPositionOfSecondItem - intPositionOfFirstItem - 1))
+        strEnd = Mid(strInput, (intPositionOfSecondItem + 1) * intSizeOfItem + 1)
+        strInput = strBeginning & Mid(strInput, intPositionOfSecondItem * intSizeOfItem + 1, intSizeOfItem) & strMiddle & Mid(strInput, intPositionOfFirstItem * intSizeOfItem + 1, intSizeOfItem) & strEnd
     End Sub
 
     ''' <summary>

@@ -81,6 +81,8 @@ Public Class classLibTests
         Assert.Equal("JNC", library.NextAlphabeticalWord("JNB"))
         Assert.Equal("JOA", library.NextAlphabeticalWord("jnz"))
         Assert.Equal("KAA", library.NextAlphabeticalWord("JZZ"))
+        Assert.Equal("", library.NextAlphabeticalWord("ZZZ"))
+        Assert.Equal("", library.NextAlphabeticalWord(""))
     End Sub
 
     <Fact>
