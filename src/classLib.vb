@@ -322,8 +322,8 @@ ErrHandler:
     ''' and negative values always give False.
     ''' </summary>
     Public Function isANumeralRank(ByVal intValue As Short, ByVal strword As String) As Boolean
-        Dim slimRank As String
-        slimRank = "STNDRDTHTHTHTHTHTHTHTHTHTHTHTHTHTHTHTHTH"
+        Dim strRank As String
+        strRank = "STNDRDTHTHTHTHTHTHTHTHTHTHTHTHTHTHTHTHTH"
         Try
             isANumeralRank = False
             If Len(strword) <> 2 Then Exit Function
@@ -340,7 +340,7 @@ ErrHandler:
                 End If
             End If
             If intValue > 0 Then
-                If Mid(slimRank, 2 * intValue - 1, 2) = UCase(strword) Then
+                If Mid(strRank, 2 * intValue - 1, 2) = UCase(strword) Then
                     isANumeralRank = True
                     Exit Function
                 End If
